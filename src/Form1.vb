@@ -32,7 +32,7 @@ Public Class Form1
             ' converted; .TIF and .tiff are skipped.
             If ext = ".tif" Then
                 bmp = Image.FromFile(s)
-                bmp.Save(nameWE & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                bmp.Save(System.IO.Path.Combine(p, nameWE & ".jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
                 ' FromFile keeps the source file locked until the image is disposed.
                 bmp.Dispose()
                 Img_Cnt = Img_Cnt + 1
