@@ -26,11 +26,10 @@ Public Class Form1
 
         Dim s As String
         For Each s In strs
-            ext = System.IO.Path.GetExtension(s)
+            ext = System.IO.Path.GetExtension(s).ToLowerInvariant()
             nameWE = System.IO.Path.GetFileNameWithoutExtension(s)
-            ' The match is exact and case-sensitive, so only names ending in lower-case .tif are
-            ' converted; .TIF and .tiff are skipped.
-            If ext = ".tif" Then
+            ' The match ignores case, so .tif, .TIF and .tiff are all converted.
+            If ext = ".tif" OrElse ext = ".tiff" Then
                 bmp = Image.FromFile(s)
                 bmp.Save(System.IO.Path.Combine(p, nameWE & ".jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
                 ' FromFile keeps the source file locked until the image is disposed.

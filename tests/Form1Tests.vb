@@ -65,13 +65,13 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Open_ConvertsLowerCaseTifsOfTheFolderBesideThem()
+    Public Sub Open_ConvertsTifsOfTheFolderBesideThem()
         Dim pics As String = NewFolder()
         Dim start As String = NewFolder()
         MakeTif(IO.Path.Combine(pics, "a.tif"), 20, 10)
         MakeTif(IO.Path.Combine(pics, "b.tif"), 30, 15)
         MakeTif(IO.Path.Combine(pics, "C.TIF"), 5, 5)
-        MakeTif(IO.Path.Combine(pics, "d.tiff"), 5, 5)
+        MakeTif(IO.Path.Combine(pics, "d.tiff"), 6, 4)
         IO.Directory.CreateDirectory(IO.Path.Combine(pics, "sub"))
         MakeTif(IO.Path.Combine(pics, "sub", "e.tif"), 5, 5)
         Dim app As Process = StartProgram(start)
@@ -85,13 +85,13 @@ Public Class Form1Tests
         Finally
             If Not app.HasExited Then app.Kill()
         End Try
-        For Each jpg As KeyValuePair(Of String, Size) In {New KeyValuePair(Of String, Size)("a.jpg", New Size(20, 10)), New KeyValuePair(Of String, Size)("b.jpg", New Size(30, 15))}
+        For Each jpg As KeyValuePair(Of String, Size) In {New KeyValuePair(Of String, Size)("a.jpg", New Size(20, 10)), New KeyValuePair(Of String, Size)("b.jpg", New Size(30, 15)), New KeyValuePair(Of String, Size)("C.jpg", New Size(5, 5)), New KeyValuePair(Of String, Size)("d.jpg", New Size(6, 4))}
             Using img As Image = Image.FromFile(IO.Path.Combine(pics, jpg.Key))
                 Assert.Equal(Imaging.ImageFormat.Jpeg.Guid, img.RawFormat.Guid)
                 Assert.Equal(jpg.Value, img.Size)
             End Using
         Next
-        Assert.Equal({"C.TIF", "a.jpg", "a.tif", "b.jpg", "b.tif", "d.tiff"}, IO.Directory.GetFiles(pics).Select(AddressOf IO.Path.GetFileName).OrderBy(Function(n) n, StringComparer.Ordinal))
+        Assert.Equal({"C.TIF", "C.jpg", "a.jpg", "a.tif", "b.jpg", "b.tif", "d.jpg", "d.tiff"}, IO.Directory.GetFiles(pics).Select(AddressOf IO.Path.GetFileName).OrderBy(Function(n) n, StringComparer.Ordinal))
         Assert.Equal(1, IO.Directory.GetFiles(IO.Path.Combine(pics, "sub")).Length)
         Assert.Empty(IO.Directory.GetFileSystemEntries(start))
     End Sub
